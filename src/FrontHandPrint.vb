@@ -144,7 +144,7 @@ Public Class FrontHandPrint
         iCountCallsToReadPBN = 0
         Debug.WriteLineIf(1 = 1, "")
 
-        sCardSymbolFolder = My.Application.Info.DirectoryPath & "\aux_files\"
+        sCardSymbolFolder = Path.Combine(My.Application.Info.DirectoryPath, "aux_files") & Path.DirectorySeparatorChar
         sApp = Application.ExecutablePath
         sAppDrive = sApp.Substring(0, 2)
         sCmd = Command()
@@ -344,7 +344,7 @@ Public Class FrontHandPrint
                 Debug.WriteLineIf(LDbg, "fChangeAndCopyJPG: " + b1.ToString)
                 sDataDrive = sSelectedPBNfile.Substring(0, 2)
                 Debug.WriteLineIf(LDbg, "in showdialog ok sDataDrive: " + sDataDrive + "<--")
-                iLoc = InStrRev(sSelectedPBNfile, "\")
+                iLoc = InStrRev(sSelectedPBNfile.Replace("/", "\"), "\")
                 ' Remembered as the next dialog's start folder, without the trailing backslash.
                 sInitialDirectory = sSelectedPBNfile.Substring(0, iLoc - 1)
                 iLoc = InStrRev(sInitialDirectory.ToUpper, "\EVENTS")
@@ -361,7 +361,7 @@ Public Class FrontHandPrint
         End If
         Debug.WriteLineIf(LDbg, "before splitting filename: " + sSelectedPBNfile)
         iLen = Len(sSelectedPBNfile)
-        iLoc = InStrRev(sSelectedPBNfile, "\")
+        iLoc = InStrRev(sSelectedPBNfile.Replace("/", "\"), "\")
         If iLoc <> 0 Then
             ' sPath keeps the trailing backslash. A name without any backslash is taken as a file
             ' in "C:\".
@@ -910,7 +910,7 @@ L1:
         End If
 
         sPathKghp = Application.ExecutablePath
-        iLocalDbg = InStrRev(sPathKghp, "\")
+        iLocalDbg = InStrRev(sPathKghp.Replace("/", "\"), "\")
         If iLocalDbg > 0 Then
             ' Substring keeps the trailing backslash, so the literal's own backslash doubles it
             ' and the Replace calls collapse it. Example: "C:\Apps\FrontHandPrint.exe" gives
@@ -932,7 +932,7 @@ L1:
                 Dim HPstart As New ProcessStartInfo
                 HPstart.FileName = sPathKghp
                 Debug.WriteLineIf(bNirwana, "HPstart.FileName: " & HPstart.FileName)
-                HPstart.Arguments = sDataFolder & sPrintIniName
+                HPstart.Arguments = """" & sDataFolder & sPrintIniName & """"
                 Debug.WriteLineIf(bNirwana, "HPstart.Arguments: " & HPstart.Arguments)
                 Process.Start(HPstart)
                 Debug.WriteLineIf(bNirwana, "HPstart command given for file ín release folder")
@@ -968,8 +968,8 @@ L0:
 
         dte.Visible = True
         ' BringToFront moves the picker to index 0 of the header group's Controls and shifts the
-        ' other children up by one. SendToBack below puts it last again, at index 9. Until then,
-        ' index lookups in this group see the shifted order.
+        ' other children up by one. SendToBack after the wait puts it last again, at index 9,
+        ' before the index lookups below.
         dte.BringToFront()
         Debug.WriteLine("subAddDate start")
         ' Blocks here, pumping messages, until the picker's ValueChanged handler clears
@@ -977,6 +977,7 @@ L0:
         Do While bWaitForDate
             Application.DoEvents()
         Loop
+        dte.SendToBack()
         Debug.WriteLine("subAddDate ste=" + sDate)
 
         ' Only dot-separated dates (day.month.year) are rebuilt, as year-month-day with two-digit
@@ -1000,7 +1001,6 @@ L0:
             .Text += " " & sDate
         End With
         dte.Visible = False
-        dte.SendToBack()
         ' Re-arms the wait for the next date selection.
         bWaitForDate = True
     End Sub
@@ -1063,11 +1063,8 @@ L0:
         End If
     End Sub
     Private Sub subSelectDate(sender As Object, e As EventArgs)
-        ' DateTimePicker.ToString gives "System.Windows.Forms.DateTimePicker, Value: " followed by
-        ' the value. The third space-separated part is therefore the short date as the current
-        ' culture writes it, without the time.
-        Dim sParts() As String = sender.ToString.Split(New Char() {" "c})
-        sDate = sParts(2)
+        ' The picked date's short form as the current culture writes it, without the time.
+        sDate = CType(sender, DateTimePicker).Value.ToShortDateString
 
         ' Releases the wait loop in subAddDate.
         bWaitForDate = False
@@ -2123,6 +2120,7 @@ L0:
         If File.Exists(sKBLdriveFolderFileInEvent) Then File.Delete(sKBLdriveFolderFileInEvent)
         If File.Exists(sJPGdriveFolderFileInEvent) Then File.Delete(sJPGdriveFolderFileInEvent)
         If File.Exists(sDLMdriveFolderFileInEvent) Then File.Delete(sDLMdriveFolderFileInEvent)
+        If File.Exists(sPBNdriveFolderFileInEventBU) Then File.Delete(sPBNdriveFolderFileInEventBU)
 
         sAddDirectory = sAddDrive & "\BOS\Events\" & sEventName
         sDataFolder = sAddDrive & "\BOS\Events\" & sEventName & "\DATA\"
@@ -2269,7 +2267,7 @@ L0:
 
         If bMustwriteIniToProgramFolder Then
             MsgBox("copy code here", vbOKOnly, "remember")
-            Dim sInifileName3 As String = My.Application.Info.DirectoryPath & sPrintIniName
+            Dim sInifileName3 As String = My.Application.Info.DirectoryPath & "\" & sPrintIniName
             If File.Exists(sInifileName3) Then File.Delete(sInifileName3)
             Dim fs3 As New FileStream(sInifileName3, FileMode.CreateNew, FileAccess.Write)
 
@@ -2358,11 +2356,11 @@ L0:
             bFileExistsInAuxfileDirectory = True
             sMem = sAuxFilesFolder & sPrintIniName
             Debug.WriteLineIf(bLDbg, "will be reading from sauxfilesfolder: " & sAuxFilesFolder & "<--")
-        ElseIf File.Exists(My.Application.Info.DirectoryPath & sPrintIniName) Then
+        ElseIf File.Exists(My.Application.Info.DirectoryPath & "\" & sPrintIniName) Then
             MsgBox("Reading PrintPBNdata.ini from program folder" & vbNewLine & My.Application.Info.DirectoryPath & vbNewLine & "this happens if you do not start program from BOS",
                    vbInformation, "Perhaps error")
             Debug.WriteLineIf(bLDbg, "will be reading from application folder: " & My.Application.Info.DirectoryPath & "<--")
-            sMem = My.Application.Info.DirectoryPath & sPrintIniName
+            sMem = My.Application.Info.DirectoryPath & "\" & sPrintIniName
             bMustwriteIniToProgramFolder = True
         Else
             MsgBox("No old inifolder was found", vbExclamation, "write once first")
@@ -2809,14 +2807,14 @@ L0:
         fRename = sSelectedPBNfile
         Dim aryFi As FileInfo() = di.GetFiles("*.pbn")
         Debug.WriteLineIf(bLDbg, "starting 01")
-        If aryFi.GetUpperBound(0) > 1 Then
+        If aryFi.GetUpperBound(0) > 0 Then
             MsgBox("there are several PBNfiles" + vbNewLine + "cannot select which one to use", vbInformation, "exiting")
         Else
             If aryFi.GetUpperBound(0) = 0 Then iPBN += 1
             ' Renames by copy then delete, so the file ends up under the name built from event and
             ' session.
             For Each fi As FileInfo In aryFi
-                If fi.FullName <> fRename Then
+                If fi.FullName.Replace("\", "/") <> fRename.Replace("\", "/") Then
                     FileCopy(fi.FullName, fRename)
                     File.Delete(fi.FullName)
                 End If
@@ -2825,12 +2823,12 @@ L0:
 
             fRename = sSelectedHTMfile
             aryFi = di.GetFiles("*.htm")
-            If aryFi.GetUpperBound(0) > 1 Then
+            If aryFi.GetUpperBound(0) > 0 Then
                 MsgBox("There are several HTMfiles" + vbNewLine + "cannot select which one to use", vbInformation, "exiting")
             Else
                 If aryFi.GetUpperBound(0) = 0 Then iHTM += 1
                 For Each fi As FileInfo In aryFi
-                    If fi.FullName <> fRename Then
+                    If fi.FullName.Replace("\", "/") <> fRename.Replace("\", "/") Then
                         FileCopy(fi.FullName, fRename)
                         File.Delete(fi.FullName)
                     End If
@@ -2841,12 +2839,12 @@ L0:
                 Dim diBos As DirectoryInfo = New DirectoryInfo(sDriveBosDir & "\" & sEventName)
                 fRename = sSelectedPBNfile
                 aryFi = diBos.GetFiles("*.pbn")
-                If aryFi.GetUpperBound(0) > 1 Then
+                If aryFi.GetUpperBound(0) > 0 Then
                     MsgBox("there are several PBNfiles" + vbNewLine + "cannot select which one to use", vbInformation, "exiting")
                 Else
                     If aryFi.GetUpperBound(0) = 0 Then iPBN += 1
                     For Each fi As FileInfo In aryFi
-                        If fi.FullName <> fRename Then
+                        If fi.FullName.Replace("\", "/") <> fRename.Replace("\", "/") Then
                             FileCopy(fi.FullName, fRename)
                             File.Delete(fi.FullName)
                         End If
@@ -2855,12 +2853,12 @@ L0:
 
                     fRename = sSelectedHTMfile
                     aryFi = diBos.GetFiles("*.htm")
-                    If aryFi.GetUpperBound(0) > 1 Then
+                    If aryFi.GetUpperBound(0) > 0 Then
                         MsgBox("There are several HTMfiles" + vbNewLine + "cannot select which one to use", vbInformation, "exiting")
                     Else
                         If aryFi.GetUpperBound(0) = 0 Then iHTM += 1
                         For Each fi As FileInfo In aryFi
-                            If fi.FullName <> fRename Then
+                            If fi.FullName.Replace("\", "/") <> fRename.Replace("\", "/") Then
                                 FileCopy(fi.FullName, fRename)
                                 File.Delete(fi.FullName)
                             End If

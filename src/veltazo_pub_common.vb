@@ -46,8 +46,8 @@ Module veltazo_commonIniTags
     Public sDealsGenerated As String
     Public sFirstDealGenerated As String                                        'HandPrintPBN
     Public sLastDealGenerated As String                                         'HandPrintPBN
-    Public iFirstDealToPrint As String
-    Public iLastDealToPrint As String
+    Public iFirstDealToPrint As String = ""
+    Public iLastDealToPrint As String = ""
     Public sPrintAmount As String                                               'All files
     Public sCopyToDesktop As String                                             'HandPrintPBN
     Public sUseInternetForHelp As String                                        'FrontHandPrint
