@@ -2112,7 +2112,7 @@ L0:
         fAddEventFolders = True
     End Function
     ''' <summary>
-    ''' Deletes the event's PBN, KBL, JPG and DLM files, then its folders.
+    ''' Deletes the event's PBN, its backup, KBL, JPG and DLM files, then its folders.
     ''' </summary>
     Private Function fDeleteEventFolders() As Boolean
         Dim sAddDrive As String = sDataDrive, sAddDirectory As String
@@ -2125,7 +2125,7 @@ L0:
         sAddDirectory = sAddDrive & "\BOS\Events\" & sEventName
         sDataFolder = sAddDrive & "\BOS\Events\" & sEventName & "\DATA\"
         sDumpFolder = sAddDrive & "\BOS\Events\" & sEventName & "\DUMP\"
-        ' Directory.Delete without recursion needs an empty folder, so the four known files are
+        ' Directory.Delete without recursion needs an empty folder, so the five known files are
         ' deleted first. Any other file left in DATA or DUMP, or a non-empty event folder, makes
         ' it throw.
         If Directory.Exists(sDataFolder) Then Directory.Delete(sDataFolder)
