@@ -1,19 +1,13 @@
 Namespace Tests
     Public Class LoadPbnTests
-        Shared ReadOnly Data As String = Ui.Events & "Club/DATA/"
-
-        Shared Function Load() As Global.FrontHandPrint.FrontHandPrint
-            Dim form = Ui.Start()
-            CType(form.Controls(1), Button).PerformClick()
-            Return form
-        End Function
+        Shared ReadOnly Data As String = Ui.ClubData
 
         <Fact>
         Public Sub ChosenFileIsCopiedCleanedCountedAndConvertedToDlm()
             If Spawned(Me) Then Return
             Ui.Clean("Club")
             Ui.Files.Enqueue(Pbn.Club())
-            Dim form = Load()
+            Dim form = Ui.StartAndLoad()
             Dim copy As String = File.ReadAllText(Data & "Club#1.pbn")
             Assert.True(File.Exists(Data & "Club#1_backup.pbn"))
             Assert.DoesNotContain(" " & vbCrLf, copy)
@@ -36,7 +30,7 @@ Namespace Tests
         Public Sub CancelledDialogLoadsNothing()
             If Spawned(Me) Then Return
             Ui.Clean("Club")
-            Dim form = Load()
+            Dim form = Ui.StartAndLoad()
             Assert.True(Ui.Said("Select the file again"))
             Assert.True(form.Controls(1).Enabled)
             Assert.False(form.Controls(2).Enabled)
@@ -49,7 +43,7 @@ Namespace Tests
             Dim path As String = Ui.Program & "pick/Club#1.pbn"
             Pbn.Write(path, Enumerable.Range(1, 6).Select(Function(i) "E" & Pbn.Shuffled(i).Substring(1)).ToArray)
             Ui.Files.Enqueue(path)
-            Dim form = Load()
+            Dim form = Ui.StartAndLoad()
             Assert.True(Ui.Said("Please select another PBN"))
             Assert.Equal("", form.Controls(6).Controls(6).Text)
             Assert.True(File.Exists(path))
@@ -71,14 +65,10 @@ Namespace Tests
             Dim path As String = Pbn.Club()
             File.AppendAllText(path, "[Board ""7""]" & vbCrLf & "[Deal """"]" & vbCrLf)
             Ui.Files.Enqueue(path)
-            Dim form = Load()
+            Dim form = Ui.StartAndLoad()
             Assert.True(Ui.Said("Now exiting this PBN load!"))
             Assert.Equal("", form.Controls(6).Controls(6).Text)
-            For i As Integer = 1 To 100
-                If File.Exists(Ui.Program & "WordPad.log") Then Exit For
-                Threading.Thread.Sleep(100)
-            Next
-            Assert.Equal(path, File.ReadAllText(Ui.Program & "WordPad.log").Trim)
+            Assert.Equal(path, Ui.WaitFor(Ui.Program & "WordPad.log").Trim)
         End Sub
     End Class
 End Namespace

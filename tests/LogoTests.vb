@@ -1,13 +1,11 @@
 Namespace Tests
     Public Class LogoTests
-        Shared ReadOnly Data As String = Ui.Events & "Club/DATA/"
+        Shared ReadOnly Data As String = Ui.ClubData
 
         Shared Function Loaded() As Global.FrontHandPrint.FrontHandPrint
             Ui.Clean("Club")
             Ui.Files.Enqueue(Pbn.Club())
-            Dim form = Ui.Start()
-            CType(form.Controls(1), Button).PerformClick()
-            Return form
+            Return Ui.StartAndLoad()
         End Function
 
         Shared Function Jpg() As String

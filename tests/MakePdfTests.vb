@@ -1,6 +1,6 @@
 Namespace Tests
     Public Class MakePdfTests
-        Shared ReadOnly Data As String = Ui.Events & "Club/DATA/"
+        Shared ReadOnly Data As String = Ui.ClubData
 
         ''' <summary>Loads Club#1.pbn, with a .kbl already in the event unless makeable is to be solved.</summary>
         Shared Function Loaded(withKbl As Boolean, ParamArray deals() As String) As Global.FrontHandPrint.FrontHandPrint
@@ -8,8 +8,7 @@ Namespace Tests
             Dim path As String = Pbn.Club()
             If deals.Length > 0 Then Pbn.Write(path, deals)
             Ui.Files.Enqueue(path)
-            Dim form = Ui.Start()
-            CType(form.Controls(1), Button).PerformClick()
+            Dim form = Ui.StartAndLoad()
             If withKbl Then File.WriteAllText(Data & "Club#1.kbl", "")
             Return form
         End Function
@@ -18,14 +17,6 @@ Namespace Tests
             If sizeRow > 0 Then CType(form.Controls(4).Controls(3 + 4 * (sizeRow - 1)), RadioButton).PerformClick()
             CType(form.Controls(2), Button).PerformClick()
         End Sub
-
-        Shared Function Log() As String
-            For i As Integer = 1 To 100
-                If File.Exists(Data & "HandprintPBN.log") Then Return File.ReadAllText(Data & "HandprintPBN.log")
-                Threading.Thread.Sleep(100)
-            Next
-            Return ""
-        End Function
 
         <Fact>
         Public Sub WritesTheIniWithTheChoicesAndStartsHandprintWithIt()
@@ -45,7 +36,7 @@ Namespace Tests
             Next
             Assert.Contains(ini, Function(line) line.StartsWith("JPGfile = ") AndAlso line.EndsWith("\DATA\Club#1.jpg"))
             Assert.Equal(ini, File.ReadAllLines(Ui.Aux & "PrintPBNdata.ini"))
-            Dim started As String = Log()
+            Dim started As String = Ui.WaitFor(Data & "HandprintPBN.log")
             Assert.Contains("\BOS\Events\Club\DATA\PrintPBNdata.ini", started)
             Assert.Contains("Deals = 1 to 6", started)
             Assert.Contains("Club#1.kbl exists: True", started)
@@ -62,7 +53,7 @@ Namespace Tests
             MakePdf(form, 0)
             Assert.True(Ui.Said("Do selection"))
             Assert.False(File.Exists(Data & "PrintPBNdata.ini"))
-            Assert.Equal("", Log())
+            Assert.Equal("", Ui.WaitFor(Data & "HandprintPBN.log"))
         End Sub
 
         <Fact>

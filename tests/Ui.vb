@@ -14,6 +14,7 @@ Namespace Tests
         Public Shared ReadOnly Program As String = AppDomain.CurrentDomain.BaseDirectory
         Public Shared ReadOnly Events As String = Program.Substring(0, 2) & "/BOS/Events/"
         Public Shared ReadOnly Aux As String = Program.Substring(0, 2) & "/BOS/Other_programs/aux_files/"
+        Public Shared ReadOnly ClubData As String = Events & "Club/DATA/"
         Shared ReadOnly Handled As New HashSet(Of Form)
         Shared WithEvents Clock As Timer
 
@@ -33,6 +34,22 @@ Namespace Tests
             Dim form As New Global.FrontHandPrint.FrontHandPrint
             form.Show()
             Return form
+        End Function
+
+        ''' <summary>Starts the program and presses Load PBN; the dialog takes the queued file.</summary>
+        Public Shared Function StartAndLoad() As Global.FrontHandPrint.FrontHandPrint
+            Dim form = Start()
+            CType(form.Controls(1), Button).PerformClick()
+            Return form
+        End Function
+
+        ''' <summary>The text of a file that a started program writes, or "" when it has not come within 10 s.</summary>
+        Public Shared Function WaitFor(path As String) As String
+            For i As Integer = 1 To 100
+                If File.Exists(path) Then Return File.ReadAllText(path)
+                Threading.Thread.Sleep(100)
+            Next
+            Return ""
         End Function
 
         ''' <summary>True when a message box with this caption has been answered.</summary>
