@@ -588,7 +588,7 @@ Public Class FrontHandPrint
             ReDim sPBNdeals(100)
         End If
         Debug.WriteLineIf(LDbg, "now  iPBNdealsInFile: " + CType(100, String))
-        If iPBNdealsInFile >= 161 Then
+        If iLoc >= 161 Then
             MsgBox("There are more than 160 deals" + vbNewLine + "in one file. This is too much" + vbNewLine + "for Handprint. Exiting reading" + vbNewLine + "of PBN-file", vbCritical, "Change your PBN")
             Return False
         End If
@@ -2150,7 +2150,7 @@ L0:
         If File.Exists(sInifileName1) Then File.Delete(sInifileName1)
         Dim fs As New FileStream(sInifileName1, FileMode.CreateNew, FileAccess.Write)
 
-        Using sw As New StreamWriter(fs)
+        Using sw As New StreamWriter(fs) With {.NewLine = vbNewLine}
             Debug.WriteLineIf(bDebugWKI, "write first file " + sInifileName1)
             sw.WriteLine(";")
             sw.WriteLine("[PrintHeaderTags]")
@@ -2212,7 +2212,7 @@ L0:
         If File.Exists(sInifileName2) Then File.Delete(sInifileName2)
         Dim fs2 As New FileStream(sInifileName2, FileMode.CreateNew, FileAccess.Write)
 
-        Using sw As New StreamWriter(fs2)
+        Using sw As New StreamWriter(fs2) With {.NewLine = vbNewLine}
             Debug.WriteLineIf(bDebugWKI, "write second file " + sInifileName2)
             sw.WriteLine(";")
             sw.WriteLine("[PrintHeaderTags]")
@@ -2271,7 +2271,7 @@ L0:
             If File.Exists(sInifileName3) Then File.Delete(sInifileName3)
             Dim fs3 As New FileStream(sInifileName3, FileMode.CreateNew, FileAccess.Write)
 
-            Using sw As New StreamWriter(fs3)
+            Using sw As New StreamWriter(fs3) With {.NewLine = vbNewLine}
                 Debug.WriteLineIf(bDebugWKI, "write second file " + sInifileName3)
                 sw.WriteLine(";")
                 sw.WriteLine("[PrintHeaderTags]")

@@ -58,6 +58,18 @@ Namespace Tests
         End Sub
 
         <Fact>
+        Public Sub MoreThan160DealsAreRefused()
+            If Spawned(Me) Then Return
+            Ui.Clean("Club")
+            Dim path As String = Ui.Program & "pick/Club#1.pbn"
+            Pbn.Write(path, Enumerable.Range(1, 161).Select(Function(i) Pbn.Shuffled(i)).ToArray)
+            Ui.Files.Enqueue(path)
+            Ui.StartAndLoad()
+            Assert.True(Ui.Said("Change your PBN"))
+            Assert.False(Ui.Said("fLoadPBN general error"))
+        End Sub
+
+        <Fact>
         Public Sub EmptyDealOpensTheFileInWordPad()
             If Spawned(Me) Then Return
             Ui.Clean("Club")

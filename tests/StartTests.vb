@@ -22,20 +22,22 @@ Namespace Tests
         End Sub
 
         <Fact>
-        Public Sub IniInAuxFilesIsReadBackAtStart()
+        Public Sub IniWrittenByMakePdfIsReadBackAtTheNextStart()
             If Spawned(Me) Then Return
             Ui.Clean()
-            File.WriteAllText(Ui.Aux & "PrintPBNdata.ini", String.Join(vbCrLf, {";", "[PrintHeaderTags]",
-                "FirstRowLeft = Bridge Club", "FirstRowRight = Pairs", "SecondRowLeft = Autumn Cup", "SecondRowRight = Director Anna",
-                "FirstDealToPrint = 1", "LastDealToPrint = 24", "[LayoutTags]", "PrintHPpoints = Yes", "PrintStatistics = No",
-                "SuitSymbol = optColor2", "BoldCardHead = 2", ""}))
-            Dim form = Ui.Start()
-            Assert.Equal({"Bridge Club", "Autumn Cup", "Pairs", "Director Anna"},
+            Dim form = MakePdfTests.Loaded(True)
+            form.Controls(5).Controls(2).Text = "Bar Club Round"
+            form.Controls(5).Controls(5).Text = "Director Anna"
+            CType(form.Controls(7).Controls(7), RadioButton).PerformClick()
+            CType(form.Controls(7).Controls(10), CheckBox).Checked = True
+            MakePdfTests.MakePdf(form)
+            form.Close()
+            form = Ui.Start()
+            Assert.Equal({"Bar Club Round", "eg. Competition Name", "eg. Scoring type", "Director Anna"},
                          Enumerable.Range(2, 4).Select(Function(i) form.Controls(5).Controls(i).Text).ToArray)
-            Assert.False(CType(form.Controls(7).Controls(10), CheckBox).Checked)
-            Assert.True(CType(form.Controls(7).Controls(11), CheckBox).Checked)
-            Assert.True(CType(form.Controls(7).Controls(8), RadioButton).Checked)
-            Assert.False(Ui.Said("write once first"))
+            Assert.True(CType(form.Controls(7).Controls(10), CheckBox).Checked)
+            Assert.False(CType(form.Controls(7).Controls(11), CheckBox).Checked)
+            Assert.True(CType(form.Controls(7).Controls(7), RadioButton).Checked)
         End Sub
 
         <Fact>
