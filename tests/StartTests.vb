@@ -24,7 +24,6 @@ Namespace Tests
         <Fact>
         Public Sub IniWrittenByMakePdfIsReadBackAtTheNextStart()
             If Spawned(Me) Then Return
-            Ui.Clean()
             Dim form = MakePdfTests.Loaded(True)
             form.Controls(5).Controls(2).Text = "Bar Club Round"
             form.Controls(5).Controls(5).Text = "Director Anna"
