@@ -40,6 +40,9 @@ Namespace Tests
                 .WorkingDirectory = folder, .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
             start.EnvironmentVariables(Key) = test.GetType.FullName & "." & name
             start.EnvironmentVariables("MONO_IOMAP") = "all"
+            ' Mono's file dialog keeps its last folder in $HOME/.mono/mwf_config; a home of the
+            ' tests' own keeps a folder that a user or an earlier clone left there out of them.
+            start.EnvironmentVariables("HOME") = folder
             start.EnvironmentVariables("LD_PRELOAD") = "libdds.so.0"
             Using p As Process = Process.Start(start)
                 Dim output = p.StandardOutput.ReadToEndAsync(), errors = p.StandardError.ReadToEndAsync()
