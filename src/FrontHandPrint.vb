@@ -206,6 +206,7 @@ Public Class FrontHandPrint
             bHasCommandstring = True
             Debug.WriteLineIf(bLDbg, sCmd + "Started from BOS")
             bOK = splitBOScommandParameters(sCmd)
+            If Not bOK Then Me.Close() : Exit Sub
             ' The drive with colon, such as "D:", of the data folder from the command line.
             sDataDrive = sDriveBosDirEventData.Substring(0, 2)
             Debug.WriteLine("in scommandlen>0 sDataDrive: " + sDataDrive + "<--")
@@ -249,9 +250,9 @@ Public Class FrontHandPrint
         End If
 
         Debug.WriteLineIf(bLDbg, "before fReadKludgeINI: " + bOK.ToString)
-        ' Runs after the PBN handling above, so the JPGfile and MakeableFile paths from the ini
-        ' replace the ones set there. It needs sAuxFilesFolder, which fCreateStandardBOSfolders
-        ' set earlier in this method.
+        ' Runs after the PBN handling above, so the JPGfile path from the ini, and the
+        ' MakeableFile path from an ini in the event's DATA folder, replace the ones set there.
+        ' It needs sAuxFilesFolder, which fCreateStandardBOSfolders set earlier in this method.
         bOK = fReadKludgeINI(0 = 1)
         Debug.WriteLineIf(bLDbg, "after fReadKludgeINI: " + bOK.ToString)
         Debug.WriteLineIf(0 = 1, "------read from ini start---------------------")
@@ -887,6 +888,9 @@ L1:
                 ' fGenerateMakeable runs to the end on the UI thread before returning. The
                 ' progress bar is repainted only by its explicit Refresh calls.
                 bOK = fGenerateMakeable(0 = 1)
+                ' A runtime error while solving returns False: no KBL is written and HandprintPBN
+                ' is not started.
+                If Not bOK Then oProgress.Visible = False : olbl.Text = "" : Exit Sub
                 Do
                     Application.DoEvents()
                 Loop Until bOK
@@ -1348,7 +1352,7 @@ L0:
             Else
                 iWidth = -10
             End If
-            If oRadio.Tag Is "55" Then iIndexToDealsPerPage = 14 : oRadio.Checked = True
+            If oRadio.Tag = "55" Then iIndexToDealsPerPage = 14 : oRadio.Checked = True
             iFTDisp = 0
             oLab3.TextAlign = ContentAlignment.MiddleRight
             oLab3.Location = New Point(iFHe + iWidth + iFTDisp, iYDelta + iFYDelta + ix * iDelta + iTDelta)
@@ -2376,7 +2380,8 @@ L0:
             fl.Close()
             ' Keys are found by plain substring search, and the first hit anywhere in the file
             ' wins. A missing key leaves the current value untouched. Only the header texts, deal
-            ' range, JPGfile, MakeableFile, PrintHPpoints, PrintStatistics, SuitSymbol and
+            ' range, JPGfile, MakeableFile (from the DATA folder's ini only, as another folder's
+            ' ini names another event's file), PrintHPpoints, PrintStatistics, SuitSymbol and
             ' BoldCardHead are read back. The layout keys, PrintMakeable and PrintLogo keep their
             ' current values.
             sSearch = "FirstRowLeft"
@@ -2437,7 +2442,7 @@ L0:
             End If
             sSearch = "MakeableFile"
             iLoc1 = InStr(sMem, sSearch)
-            If iLoc1 > 0 Then
+            If iLoc1 > 0 And bFileExistsInDataDirectory Then
                 iLoc2 = InStr(iLoc1, sMem, "=")
                 iLoc3 = InStr(iLoc2, sMem, vbNewLine)
                 sKBLdriveFolderFileInEvent = sMem.Substring(iLoc2 + 1, iLoc3 - 2 - iLoc2).Trim

@@ -283,6 +283,7 @@ Module Module1
         FileClose(iTempFPtr)
         Return (True)
 L1:
+        FileClose(iTempFPtr)
         MsgBox("Error in fSaveToDLM")
         Return (fSaveToDLM)
     End Function

@@ -26,6 +26,21 @@ Namespace Tests
         End Sub
 
         <Fact>
+        Public Sub NewEventSolvesItsOwnMakeableWhenTheLastIniNamesAnother()
+            If Spawned(Me, Start) Then Return
+            Clean()
+            Pbn.Write(Data & "Club#1.pbn", Pbn.Shuffled(1), Pbn.Shuffled(2))
+            Directory.CreateDirectory("/D/BOS/Events/Old/data")
+            File.WriteAllText("/D/BOS/Events/Old/data/Old#1.kbl", "")
+            Directory.CreateDirectory(Ui.Aux)
+            File.WriteAllText(Ui.Aux & "PrintPBNdata.ini", "MakeableFile = /D/BOS/Events/Old/data/Old#1.kbl" & vbCrLf)
+            Ui.Replies("Makeable is needed for Optimum contracts") = DialogResult.Yes
+            MakePdfTests.MakePdf(Ui.Start())
+            Assert.Equal(160, File.ReadAllLines(Data & "Club#1.kbl").Length)
+            Assert.Contains(File.ReadAllLines(Data & "PrintPBNdata.ini"), Function(line) line.StartsWith("MakeableFile = ") AndAlso line.EndsWith("Club#1.kbl"))
+        End Sub
+
+        <Fact>
         Public Sub MissingSessionIsReportedAndNothingLoads()
             If Spawned(Me, "Event=Club BOS=/D/BOS/Events") Then Return
             Clean()

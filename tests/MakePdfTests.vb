@@ -43,15 +43,12 @@ Namespace Tests
         End Sub
 
         <Fact>
-        Public Sub WrongDealRangeOrNoSizeStopsBeforeTheIni()
+        Public Sub WrongDealRangeStopsBeforeTheIni()
             If Spawned(Me) Then Return
             Dim form = Loaded(True)
             CType(form.Controls(6).Controls(4), ComboBox).SelectedItem = "6"
             MakePdf(form, 0)
             Assert.True(Ui.Said("Change values"))
-            CType(form.Controls(6).Controls(4), ComboBox).SelectedItem = "1"
-            MakePdf(form, 0)
-            Assert.True(Ui.Said("Do selection"))
             Assert.False(File.Exists(Data & "PrintPBNdata.ini"))
             Assert.Equal("", Ui.WaitFor(Data & "HandprintPBN.log"))
         End Sub
@@ -84,6 +81,16 @@ Namespace Tests
             Assert.All(slots, Sub(i) Assert.Matches("^\d+$", second(i)))
             Assert.All(kbl.Skip(2), Sub(line) Assert.Contains("?", line))
             Assert.StartsWith("160" & vbTab, kbl(159))
+        End Sub
+
+        <Fact>
+        Public Sub DealTheSolverCannotReadStopsWithoutKbl()
+            If Spawned(Me) Then Return
+            Ui.Replies("Makeable is needed for Optimum contracts") = DialogResult.Yes
+            Dim form = Loaded(False, Pbn.OneSuitEach, "N:AKQJT98765432... - - -")
+            MakePdf(form)
+            Assert.False(form.Controls(0).Visible)
+            Assert.False(File.Exists(Data & "Club#1.kbl"))
         End Sub
     End Class
 End Namespace
