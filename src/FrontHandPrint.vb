@@ -311,8 +311,8 @@ Public Class FrontHandPrint
     ''' </summary>
     Private Function fLoadPBN(bAskForPBNfileName As Boolean, bDbg As Boolean) As Boolean
         Dim LDbg As Boolean = bDbg
-        Dim iPLoc, iLoc, iLen, iAlky, iWrite As Integer, sOnlyFile, sPBNstm, sLayer As String,
-            sMem As String, sLeft As String = "", bEasy As Boolean
+        Dim iPLoc, iLoc, iLen, iDealsRead, iWrite As Integer, sOnlyFile, sPBNstm, sLayer As String,
+            sMem As String, sLeft As String = "", bTrimmed As Boolean
         Dim b1 As Boolean = True, b2 As Boolean = True, b3 As Boolean = True, b4 As Boolean = True, b5 As Boolean = True, b6 As Boolean = True
         Dim sSearchE As String = "[Deal ""N:", sSearchA As String = "[Deal """, sSearchL As String = "[Deal """"]"
         Dim oButton As Button, fl As FileStream, br As BinaryReader, sTeFileN As Object
@@ -526,15 +526,15 @@ Public Class FrontHandPrint
         ' Drops blank lines at the end two characters at a time, until the text ends with a single
         ' CRLF.
         Do
-            bEasy = False
+            bTrimmed = False
             iLoc = sLayer.Length
             Debug.WriteLineIf(LDbg, "size is now before: " + sLayer.Length.ToString)
             sPBNstm = sLayer.Substring(iLoc - 4, 4)
             If sPBNstm = vbNewLine & vbNewLine Then
-                bEasy = True
+                bTrimmed = True
                 sLayer = sLayer.Substring(0, iLoc - 2)
             End If
-        Loop While bEasy
+        Loop While bTrimmed
         sMem = sLayer
         Debug.WriteLineIf(LDbg, "size is now after: " + sMem.Length.ToString)
         If File.Exists(sPBNdriveFolderFileInEvent) Then File.Delete(sPBNdriveFolderFileInEvent)
@@ -577,7 +577,7 @@ Public Class FrontHandPrint
         End With
         iWrite = Len(sSearchA)
         iLen = InStrRev(sMem, sSearchA)
-        iAlky = 0
+        iDealsRead = 0
         Debug.WriteLineIf(LDbg, "first iPBNdealsInFile: " + iPBNdealsInFile.ToString)
         If iPBNdealsInFile > iMaxdeals Then iPBNdealsInFile = iMaxdeals
         Debug.WriteLineIf(LDbg, "now  iPBNdealsInFile: " + iPBNdealsInFile.ToString)
@@ -618,10 +618,10 @@ Public Class FrontHandPrint
             sMem = sMem.Substring(0, iLen)
             iLen = InStrRev(sMem, sSearchA)
             iLoc = iLoc - 1
-            iAlky = iAlky + 1
+            iDealsRead = iDealsRead + 1
         Loop While iLen <> 0
 
-        iPBNdealsInFile = iAlky
+        iPBNdealsInFile = iDealsRead
 
         ' Slot 0 stays empty because deals are 1-based everywhere.
         sPBNdeals(0) = String.Empty
@@ -661,7 +661,7 @@ Public Class FrontHandPrint
             Debug.WriteLineIf(LDbg, sPBNdeals(0))
             Debug.WriteLineIf(LDbg, "------1----------------------kk " & CType(iLen, String))
             Debug.WriteLineIf(LDbg, sPBNdeals(1))
-            Debug.WriteLineIf(LDbg, "------2----------------------mm " & CType(iAlky, String))
+            Debug.WriteLineIf(LDbg, "------2----------------------mm " & CType(iDealsRead, String))
             Debug.WriteLineIf(LDbg, sPBNdeals(2))
             Debug.WriteLineIf(LDbg, "------3----------------------nn " & CType(iWrite, String))
             Debug.WriteLineIf(LDbg, sPBNdeals(3))
@@ -784,7 +784,7 @@ L1:
     ''' output.
     ''' </summary>
     Private Sub subMakePdf(sender As Object, e As EventArgs)
-        Dim iLocalDbg As Integer = 0, bShowDataToIni As Boolean = False, bNirwana As Boolean = True, sPathKghp As String, bThereIsNoMuba As Boolean = False
+        Dim iLoc As Integer = 0, bShowDataToIni As Boolean = False, bLDbg As Boolean = True, sPathKghp As String, bStartHandprint As Boolean = False
         On Error GoTo L0
         If bShowDataToIni Then MsgBox("Variable bShowDataToIni in subMakePdf" & vbNewLine &
                                       "is set to 'true'. This inhibits the" & vbNewLine &
@@ -864,7 +864,7 @@ L1:
         bOK = fWriteKludgeINI("subMakePdf", 0 = 1)
 
         If Not File.Exists(sKBLdriveFolderFileInEvent) Then
-            bThereIsNoMuba = False
+            bStartHandprint = False
             bMakeableExists = False
             If bMakeableChecked Then
 
@@ -897,7 +897,7 @@ L1:
                 oProgress.Visible = False
                 olbl.Text = "Everything solved, starting HandPrint after 5 seconds"
                 olbl.Refresh()
-                bThereIsNoMuba = True
+                bStartHandprint = True
                 ' Thread.Sleep blocks the UI thread. The label was refreshed first, so its text
                 ' shows during the pause.
                 Sleep(5000)
@@ -909,18 +909,18 @@ L1:
             If File.Exists(sKBLdriveFolderFileInEvent) Then File.Delete(sKBLdriveFolderFileInEvent)
             bOK = fWriteKBL()
         Else
-            bThereIsNoMuba = True
+            bStartHandprint = True
             bMakeableExists = True
         End If
 
         sPathKghp = Application.ExecutablePath
-        iLocalDbg = InStrRev(sPathKghp.Replace("/", "\"), "\")
-        If iLocalDbg > 0 Then
+        iLoc = InStrRev(sPathKghp.Replace("/", "\"), "\")
+        If iLoc > 0 Then
             ' Substring keeps the trailing backslash, so the literal's own backslash doubles it
             ' and the Replace calls collapse it. Example: "C:\Apps\FrontHandPrint.exe" gives
             ' "C:\Apps\HandprintPBN.exe". HandprintPBN is started from this program's folder, not
             ' from the Other_programs copy.
-            sPathKghp = sPathKghp.Substring(0, iLocalDbg) + "\HandprintPBN.exe"
+            sPathKghp = sPathKghp.Substring(0, iLoc) + "\HandprintPBN.exe"
             sPathKghp = sPathKghp.Replace("\\\", "\")
             sPathKghp = sPathKghp.Replace("\\", "\")
         Else
@@ -932,16 +932,16 @@ L1:
             ' HandprintPBN starts only when a KBL existed beforehand or was generated just now.
             ' Declining generation exits earlier, and with makeable unchecked and no KBL nothing
             ' is started.
-            If bThereIsNoMuba Then
+            If bStartHandprint Then
                 Dim HPstart As New ProcessStartInfo
                 HPstart.FileName = sPathKghp
-                Debug.WriteLineIf(bNirwana, "HPstart.FileName: " & HPstart.FileName)
+                Debug.WriteLineIf(bLDbg, "HPstart.FileName: " & HPstart.FileName)
                 HPstart.Arguments = """" & sDataFolder & sPrintIniName & """"
-                Debug.WriteLineIf(bNirwana, "HPstart.Arguments: " & HPstart.Arguments)
+                Debug.WriteLineIf(bLDbg, "HPstart.Arguments: " & HPstart.Arguments)
                 Process.Start(HPstart)
-                Debug.WriteLineIf(bNirwana, "HPstart command given for file ín release folder")
+                Debug.WriteLineIf(bLDbg, "HPstart command given for file ín release folder")
             End If
-            Debug.WriteLineIf(bNirwana, "HPstart command given: ")
+            Debug.WriteLineIf(bLDbg, "HPstart command given: ")
         Else
             Debug.WriteLine(sPathKghp & " " & sDataFolder & "PrintPBNdata.ini bshowdatatoini: " & bShowDataToIni.ToString)
         End If
@@ -956,16 +956,15 @@ L0:
 
     End Sub
     Private Sub subAddDate(sender As Object, e As EventArgs)
-        ' This Static local hides the form field of the same name, so the hint shows once per run
-        ' regardless of FrontHandPrint_Activated.
-        Static bDoItOnce As Boolean
+        ' A Static local, so the hint shows once per run regardless of FrontHandPrint_Activated.
+        Static bHintShown As Boolean
         Dim siDate As String = ""
-        If Not bDoItOnce Then
+        If Not bHintShown Then
             siDate += "First select month, then click another " & vbNewLine
             siDate += "time on date selector button to select " & vbNewLine
             siDate += "your day of month!" & vbNewLine
             MsgBox(siDate, vbInformation, "Year the same way.")
-            bDoItOnce = True
+            bHintShown = True
         End If
         On Error GoTo 0
         Dim dte As DateTimePicker = Me.Controls(5).Controls(9)
@@ -988,15 +987,15 @@ L0:
         ' day and month, so day 5 and month 3 become "05" and "03". Other formats are appended as
         ' read.
         If InStr(sDate, ".") > 0 Then
-            Dim sEngLong() As String = sDate.Split(CType(".", Char))
+            Dim sDateParts() As String = sDate.Split(CType(".", Char))
             ' DayOfWeek runs from 0 (Sunday) to 6, so the weekday comes from the first column of
             ' sWeekDays and row 7 is never used here.
-            Dim iiii As Integer = CType(New DateTime(CType(sEngLong(2), Integer), CType(sEngLong(1), Integer), CType(sEngLong(0), Integer)).DayOfWeek, Integer)
-            CType(Me.Controls(5).Controls(4), TextBox).Text = sWeekDays(iiii, 0)
-            For iAlky As Integer = 0 To 2
-                If Len(sEngLong(iAlky)) < 2 Then sEngLong(iAlky) = "0" & sEngLong(iAlky)
+            Dim iWeekDay As Integer = CType(New DateTime(CType(sDateParts(2), Integer), CType(sDateParts(1), Integer), CType(sDateParts(0), Integer)).DayOfWeek, Integer)
+            CType(Me.Controls(5).Controls(4), TextBox).Text = sWeekDays(iWeekDay, 0)
+            For iPart As Integer = 0 To 2
+                If Len(sDateParts(iPart)) < 2 Then sDateParts(iPart) = "0" & sDateParts(iPart)
             Next
-            sDate = (sEngLong(2) & "-" & sEngLong(1) & "-" & sEngLong(0)).Trim
+            sDate = (sDateParts(2) & "-" & sDateParts(1) & "-" & sDateParts(0)).Trim
 
         End If
         Debug.WriteLine("subAddDate end " + sDate.ToString)
@@ -1093,8 +1092,8 @@ L0:
         ' labels (0 to 2), then each row adds a radio and three labels, so row ix gets tag 4 × ix
         ' − 1. Example: row 14 has tag 55, (55 − 3) \ 4 = 13, and adding one gives index 14, the
         ' 24-deal landscape row.
-        Dim ihGuns As Integer = (CType(CType(sender, RadioButton).Tag, Integer) - 3) \ 4
-        iIndexToDealsPerPage = ihGuns + 1
+        Dim iRowFromZero As Integer = (CType(CType(sender, RadioButton).Tag, Integer) - 3) \ 4
+        iIndexToDealsPerPage = iRowFromZero + 1
         If sButtonAspect(iIndexToDealsPerPage) = "Portrait" Then
             sLandscape = "No"
         Else
@@ -1419,7 +1418,7 @@ L0:
 
         Dim iLen As Integer = 196, iWid As Integer = 532, iX As Integer = 334, iY As Integer = 22, iTxtWid As Integer = 240,
               iVSpace As Integer = 36, iLSp As Integer = 15, ih As Integer = 22, iLWid As Integer = 180,
-              iVDisp As Integer = 24, iHDisp As Integer = 24, iTextwidth As Integer = 250, iiButtonAmount As Integer = iButtonAmount
+              iVDisp As Integer = 24, iHDisp As Integer = 24, iTextwidth As Integer = 250, iRowStep As Integer = iButtonAmount
         On Error GoTo 0
         grHeaderText.Name = "SelectHeaderTexts"
         grHeaderText.Location = New Point(iX, iY)
@@ -1433,16 +1432,16 @@ L0:
             oBut3 As New Button, ocalendar As New DateTimePicker
 
         oLab1.Location = New Point(iHDisp, iVDisp)
-        ' iiButtonAmount (18) serves as the vertical step of this layout.
-        oTxt1.Location = New Point(iHDisp, iVDisp + iiButtonAmount)
-        oLab2.Location = New Point(iHDisp, iVDisp + 3 * iiButtonAmount)
-        oTxt2.Location = New Point(iHDisp, iVDisp + 4 * iiButtonAmount)
+        ' iRowStep (18) serves as the vertical step of this layout.
+        oTxt1.Location = New Point(iHDisp, iVDisp + iRowStep)
+        oLab2.Location = New Point(iHDisp, iVDisp + 3 * iRowStep)
+        oTxt2.Location = New Point(iHDisp, iVDisp + 4 * iRowStep)
         oBut2.Location = New Point(iHDisp + iTextwidth, iVDisp - 4)
-        oTxt3.Location = New Point(iHDisp + iTextwidth, iVDisp + iiButtonAmount)
-        oTxt4.Location = New Point(iHDisp + iTextwidth, iVDisp + 4 * iiButtonAmount)
-        oBut3.Location = New Point(iHDisp + iTextwidth, iVDisp - 4 + 3 * iiButtonAmount)
-        oBut1.Location = New Point(iHDisp, iVDisp + 7 * iiButtonAmount - 20)
-        ocalendar.Location = New Point(iHDisp + iTextwidth, iVDisp + 3 * iiButtonAmount + 52)
+        oTxt3.Location = New Point(iHDisp + iTextwidth, iVDisp + iRowStep)
+        oTxt4.Location = New Point(iHDisp + iTextwidth, iVDisp + 4 * iRowStep)
+        oBut3.Location = New Point(iHDisp + iTextwidth, iVDisp - 4 + 3 * iRowStep)
+        oBut1.Location = New Point(iHDisp, iVDisp + 7 * iRowStep - 20)
+        ocalendar.Location = New Point(iHDisp + iTextwidth, iVDisp + 3 * iRowStep + 52)
         ocalendar.Visible = False
         oTxt1.Width = iTxtWid
         oTxt2.Width = iTxtWid
@@ -1533,7 +1532,7 @@ L0:
         Const iLen As Integer = 126, iWid As Integer = 240, iX As Integer = 334, iY As Integer = 235,
             iLSp As Integer = 15, iCwi As Integer = 48
         Dim iLWid As Integer = 70
-        Dim ixx As Integer, iTextStartX As Integer = 30, iiTextStartY As Integer = 100, iiTopSpace As Integer = 30, iHori As Integer = 83, iVerti As Integer = 30
+        Dim ixx As Integer, iTextStartY As Integer = 30, iTextStartX As Integer = 100, iTopSpace As Integer = 30, iHori As Integer = 83, iVerti As Integer = 30
         On Error GoTo 0
         With grDealsToPrint
             .Name = "SelectDeals"
@@ -1547,16 +1546,16 @@ L0:
             oLab3 As New Label, oLab4 As New Label, oLab5 As New Label
         Dim oCboIni As New ComboBox, oCboEnd As New ComboBox
 
-        oLab1.Location = New Point(iiTextStartY, iTextStartX)
-        oLab2.Location = New Point(iiTextStartY, iTextStartX + iiTopSpace)
-        oLab3.Location = New Point(5, iTextStartX + 2 * iiTopSpace + 10)
-        oLab4.Location = New Point(5, iTextStartX + iiTopSpace + 20)
-        oLab5.Location = New Point(5, iTextStartX - 5)
+        oLab1.Location = New Point(iTextStartX, iTextStartY)
+        oLab2.Location = New Point(iTextStartX, iTextStartY + iTopSpace)
+        oLab3.Location = New Point(5, iTextStartY + 2 * iTopSpace + 10)
+        oLab4.Location = New Point(5, iTextStartY + iTopSpace + 20)
+        oLab5.Location = New Point(5, iTextStartY - 5)
         oLab5.Font = New Font("Arial Black", 24)
         oLab5.Text = ""
         oLab5.Width = 150
-        oCboIni.Location = New Point(iiTextStartY + iHori, iTextStartX)
-        oCboEnd.Location = New Point(iiTextStartY + iHori, iTextStartX + iiTopSpace)
+        oCboIni.Location = New Point(iTextStartX + iHori, iTextStartY)
+        oCboEnd.Location = New Point(iTextStartX + iHori, iTextStartY + iTopSpace)
         oCboIni.Width = iCwi
         oCboEnd.Width = iCwi
 
@@ -1612,7 +1611,7 @@ L0:
               iLSp As Integer = 15
         Dim iLWid As Integer = 140
         On Error GoTo L0
-        Const iVDisp As Integer = 24, iHDisp As Integer = 24, iHori As Integer = 20, iiiiVerti As Integer = 22
+        Const iVDisp As Integer = 24, iHDisp As Integer = 24, iHori As Integer = 20, iVerti As Integer = 22
         Dim iLeftMargin As Integer
         iLeftMargin = 150
         With grPrintingOptions
@@ -1631,18 +1630,18 @@ L0:
         Dim oImage1 As New PictureBox, oImage2 As New PictureBox, oImage3 As New PictureBox
 
         oLab1.Location = New Point(iHDisp - 4, iVDisp - 4)
-        oRad1.Location = New Point(iHDisp, iVDisp + iiiiVerti - 4)
-        oRad2.Location = New Point(iHDisp, iVDisp + 2 * iiiiVerti - 4)
-        oRad3.Location = New Point(iHDisp, iVDisp + 3 * iiiiVerti - 4)
+        oRad1.Location = New Point(iHDisp, iVDisp + iVerti - 4)
+        oRad2.Location = New Point(iHDisp, iVDisp + 2 * iVerti - 4)
+        oRad3.Location = New Point(iHDisp, iVDisp + 3 * iVerti - 4)
         oLab4.Location = New Point(iHDisp + iLeftMargin - 6, iVDisp - 4)
-        oLab5.Location = New Point(iHDisp + iHori + iLeftMargin, CInt(iVDisp + 1.5 * iiiiVerti))
-        oLab6.Location = New Point(iHDisp + iHori + iLeftMargin, iVDisp + 3 * iiiiVerti)
-        oCheck1.Location = New Point(iHDisp + iLeftMargin, CInt(iVDisp + 1.5 * iiiiVerti - 4))
-        oCheck2.Location = New Point(iHDisp + iLeftMargin, iVDisp + 3 * iiiiVerti - 4)
+        oLab5.Location = New Point(iHDisp + iHori + iLeftMargin, CInt(iVDisp + 1.5 * iVerti))
+        oLab6.Location = New Point(iHDisp + iHori + iLeftMargin, iVDisp + 3 * iVerti)
+        oCheck1.Location = New Point(iHDisp + iLeftMargin, CInt(iVDisp + 1.5 * iVerti - 4))
+        oCheck2.Location = New Point(iHDisp + iLeftMargin, iVDisp + 3 * iVerti - 4)
 
-        oImage1.Location = New Point(iHDisp + iHori, iVDisp + iiiiVerti)
-        oImage2.Location = New Point(iHDisp + iHori, iVDisp + 2 * iiiiVerti)
-        oImage3.Location = New Point(iHDisp + iHori, iVDisp + 3 * iiiiVerti)
+        oImage1.Location = New Point(iHDisp + iHori, iVDisp + iVerti)
+        oImage2.Location = New Point(iHDisp + iHori, iVDisp + 2 * iVerti)
+        oImage3.Location = New Point(iHDisp + iHori, iVDisp + 3 * iVerti)
         Debug.WriteLineIf(bdbg2, "before image 1: " + sCardSymbolFolder + " info")
         ' A missing bitmap throws and jumps to L0. This group is then never added to the form, the
         ' function returns False, and the "Do Also Print" group takes index 7 instead of 8.
@@ -1722,7 +1721,7 @@ L0:
         Debug.WriteLineIf(bdbg, "fMkFrameDoAlsoPrint")
         Const iLen As Integer = 105, iWid As Integer = 240, iX As Integer = 334, iY As Integer = 377,
             iLSp As Integer = 15, iLWid As Integer = 170
-        Const iVDisp As Integer = 20, iHDisp As Integer = 24, iHori As Integer = 20, iLeftMargin As Integer = 0, iiVerti As Integer = 20
+        Const iVDisp As Integer = 20, iHDisp As Integer = 24, iHori As Integer = 20, iLeftMargin As Integer = 0, iVerti As Integer = 20
         On Error GoTo 0
         With grPrintExtra
             .Name = "SelectExtraPrinting"
@@ -1736,13 +1735,13 @@ L0:
         Dim oCheck1 As New CheckBox, oCheck2 As New CheckBox, oCheck3 As New CheckBox, oCheck4 As New CheckBox
 
         oLab1.Location = New Point(iHDisp + iHori + iLeftMargin, iVDisp)
-        oLab2.Location = New Point(iHDisp + iHori + iLeftMargin, iVDisp + iiVerti)
-        oLab3.Location = New Point(iHDisp + iHori + iLeftMargin, iVDisp + 2 * iiVerti)
-        oLab4.Location = New Point(iHDisp + iHori + iLeftMargin, iVDisp + 3 * iiVerti)
+        oLab2.Location = New Point(iHDisp + iHori + iLeftMargin, iVDisp + iVerti)
+        oLab3.Location = New Point(iHDisp + iHori + iLeftMargin, iVDisp + 2 * iVerti)
+        oLab4.Location = New Point(iHDisp + iHori + iLeftMargin, iVDisp + 3 * iVerti)
         oCheck1.Location = New Point(iHDisp, iVDisp - 4)
-        oCheck2.Location = New Point(iHDisp, iVDisp + 1 * iiVerti - 4)
-        oCheck3.Location = New Point(iHDisp, iVDisp + 2 * iiVerti - 4)
-        oCheck4.Location = New Point(iHDisp, iVDisp + 3 * iiVerti - 4)
+        oCheck2.Location = New Point(iHDisp, iVDisp + 1 * iVerti - 4)
+        oCheck3.Location = New Point(iHDisp, iVDisp + 2 * iVerti - 4)
+        oCheck4.Location = New Point(iHDisp, iVDisp + 3 * iVerti - 4)
 
         oLab1.Height = iLSp
         oLab2.Height = iLSp
@@ -1795,9 +1794,9 @@ L0:
     Public Function fGenerateMakeable(bdbg As Boolean) As Boolean
         On Error GoTo L0
         Dim ii As Integer
-        Dim myProgress As ProgressBar, iTestIndex As Integer
+        Dim myProgress As ProgressBar, iDDSCode As Integer
 
-        Dim aarSummaryProb(3) As Integer
+        Dim aSuitSum(3) As Integer
 
         myProgress = CType(Me.Controls(0), ProgressBar)
         myProgress.Visible = True
@@ -1807,7 +1806,7 @@ L0:
         ReDim sMakeableAll(iMKBL, iPBNdealsInFile)
         Debug.WriteLineIf(bdbg, "sMakeableAll(iMKBL, iPBNdealsInFile) " + iMKBL.ToString + "  " + iPBNdealsInFile.ToString)
 
-        Dim iFor As Integer, iTri As Integer
+        Dim iRow As Integer, iCol As Integer
 
         Dim myMakeableResult(4, 3) As Integer
         Dim sHelp As String = ""
@@ -1822,18 +1821,18 @@ L0:
 
             TableDealForWrapper = fMakePBNtoArray(sPBNdeals(ii), True)
             Debug.WriteLineIf(bdbg, "after TableDealForWrapper: " + ii.ToString)
-            For iTri = 0 To 3
-                aarSummaryProb(iTri) = 0
-                For iFor = 0 To 3
+            For iCol = 0 To 3
+                aSuitSum(iCol) = 0
+                For iRow = 0 To 3
                     ' The UShort masks are copied into the Integer matrix passed to CalculateDeal.
-                    deal(iFor, iTri) = TableDealForWrapper.deal(iFor, iTri)
-                    aarSummaryProb(iTri) += TableDealForWrapper.deal(iFor, iTri)
+                    deal(iRow, iCol) = TableDealForWrapper.deal(iRow, iCol)
+                    aSuitSum(iCol) += TableDealForWrapper.deal(iRow, iCol)
                 Next
                 ' Each suit summed over the four hands must equal 32764, the value of all thirteen
                 ' cards 2 to A (see fInitializeForCards). A missing card alone lowers the sum and
                 ' an extra card alone raises it. A mismatch is only printed to the debug output,
                 ' and the deal is still solved.
-                If aarSummaryProb(iTri) <> 32764 Then Debug.Print("Error in PBN file: " + aarSummaryProb(iTri).ToString + " <>32764 for deal " + vbNewLine + sPBNdeals(ii))
+                If aSuitSum(iCol) <> 32764 Then Debug.Print("Error in PBN file: " + aSuitSum(iCol).ToString + " <>32764 for deal " + vbNewLine + sPBNdeals(ii))
 
             Next
 
@@ -1844,19 +1843,19 @@ L0:
 
             Debug.WriteLineIf(bdbg, "after ddscomwrapper : " + ii.ToString)
 
-            iTestIndex = myDDSWrapper.CalculateDeal(deal, myMakeableResult)
+            iDDSCode = myDDSWrapper.CalculateDeal(deal, myMakeableResult)
 
             Debug.WriteLineIf(bdbg, "after wrapper error code")
 
             ' Only a return of 1 counts as success. On other codes the result matrix is still
             ' copied below.
-            If iTestIndex <> 1 Then
-                Debug.WriteLineIf(bdbg, "ii: " + ii.ToString + " probably error error : " + iTestIndex.ToString)
-                Debug.WriteLineIf(bdbg, "Bo Haglund tells: " + sDDSError(-iTestIndex))
+            If iDDSCode <> 1 Then
+                Debug.WriteLineIf(bdbg, "ii: " + ii.ToString + " probably error error : " + iDDSCode.ToString)
+                Debug.WriteLineIf(bdbg, "Bo Haglund tells: " + sDDSError(-iDDSCode))
             End If
             If ii > 120 Then
 
-                sHelp = sHelp & "ii: " & ii.ToString & " " & iTestIndex.ToString & vbCrLf
+                sHelp = sHelp & "ii: " & ii.ToString & " " & iDDSCode.ToString & vbCrLf
             End If
 
             ' Result rows 0 to 3 go to the groups headed S, H, D, C (starting at slots 24, 34, 44,
@@ -1864,35 +1863,35 @@ L0:
             ' result columns 0, 1, 2, 3 go to offsets 0, 4, 2, 6, which sit under the header
             ' letters N, E, S, W at slots 4, 8, 6, 10. The line is therefore written in N, S, E, W
             ' order. Example: row 2, column 1 lands in slot 44 + 4 = 48.
-            For iFor = 0 To 4
-                For iTri = 0 To 3
-                    If iFor < 4 Then
-                        If iTri = 0 Then
-                            sMakeableOne(24 + 10 * iFor) = myMakeableResult(iFor, iTri).ToString
-                        ElseIf iTri = 1 Then
-                            sMakeableOne(24 + 10 * iFor + 4) = myMakeableResult(iFor, iTri).ToString
-                        ElseIf iTri = 2 Then
-                            sMakeableOne(24 + 10 * iFor + 2) = myMakeableResult(iFor, iTri).ToString
-                        ElseIf iTri = 3 Then
-                            sMakeableOne(24 + 10 * iFor + 6) = myMakeableResult(iFor, iTri).ToString
+            For iRow = 0 To 4
+                For iCol = 0 To 3
+                    If iRow < 4 Then
+                        If iCol = 0 Then
+                            sMakeableOne(24 + 10 * iRow) = myMakeableResult(iRow, iCol).ToString
+                        ElseIf iCol = 1 Then
+                            sMakeableOne(24 + 10 * iRow + 4) = myMakeableResult(iRow, iCol).ToString
+                        ElseIf iCol = 2 Then
+                            sMakeableOne(24 + 10 * iRow + 2) = myMakeableResult(iRow, iCol).ToString
+                        ElseIf iCol = 3 Then
+                            sMakeableOne(24 + 10 * iRow + 6) = myMakeableResult(iRow, iCol).ToString
                         End If
-                    ElseIf iFor = 4 Then
-                        If iTri = 0 Then
-                            sMakeableOne(14) = myMakeableResult(iFor, iTri).ToString
-                        ElseIf iTri = 1 Then
+                    ElseIf iRow = 4 Then
+                        If iCol = 0 Then
+                            sMakeableOne(14) = myMakeableResult(iRow, iCol).ToString
+                        ElseIf iCol = 1 Then
                             ' iButtonAmount is 18 here, the same slot as 14 + 4 for column 1.
-                            sMakeableOne(iButtonAmount) = myMakeableResult(iFor, iTri).ToString
-                        ElseIf iTri = 2 Then
-                            sMakeableOne(16) = myMakeableResult(iFor, iTri).ToString
-                        ElseIf iTri = 3 Then
-                            sMakeableOne(20) = myMakeableResult(iFor, iTri).ToString
+                            sMakeableOne(iButtonAmount) = myMakeableResult(iRow, iCol).ToString
+                        ElseIf iCol = 2 Then
+                            sMakeableOne(16) = myMakeableResult(iRow, iCol).ToString
+                        ElseIf iCol = 3 Then
+                            sMakeableOne(20) = myMakeableResult(iRow, iCol).ToString
                         End If
                     End If
                 Next
             Next
 
-            For iFor = 0 To iMKBL
-                sMakeableAll(iFor, ii) = sMakeableOne(iFor)
+            For iRow = 0 To iMKBL
+                sMakeableAll(iRow, ii) = sMakeableOne(iRow)
             Next
             sMakeableAll(0, ii) = ii.ToString
 
@@ -1993,8 +1992,8 @@ L0:
         For ii = 0 To 3
             sCol = sPBNar(ii).Split("."c)
             For ij = 0 To 3
-                Dim iiiLen As Integer = Len(sCol(ij)) - 1, iTot As UShort = 0, iC As Char
-                For ix = 0 To iiiLen
+                Dim iLastCard As Integer = Len(sCol(ij)) - 1, iTot As UShort = 0, iC As Char
+                For ix = 0 To iLastCard
                     ' Card letters are upper-cased, so "t" and "a" count as T and A.
                     iC = CType(sCol(ij).Substring(ix, 1).ToUpper, Char)
                     For ixy As Integer = 0 To 15
@@ -2341,7 +2340,7 @@ L0:
     Private Function fReadKludgeINI(bdbg As Boolean) As Boolean
         Dim iLoc1 As Integer, iLoc2 As Integer, iLoc3 As Integer
         Dim sSearch As String, sMem As String = ""
-        Dim sValue As String, iValue As Integer, bLDbg As Boolean = bdbg
+        Dim sValue As String, iBoldCardHead As Integer, bLDbg As Boolean = bdbg
         Dim bFileExistsInDataDirectory As Boolean = False, bFileExistsInAuxfileDirectory As Boolean = False
         bMustwriteIniToProgramFolder = False
         fReadKludgeINI = False
@@ -2487,10 +2486,10 @@ L0:
             If iLoc1 > 0 Then
                 iLoc2 = InStr(iLoc1, sMem, "=")
                 iLoc3 = InStr(iLoc2, sMem, vbNewLine)
-                iValue = CType(sMem.Substring(iLoc2 + 1, iLoc3 - 2 - iLoc2).Trim, Integer)
-                Debug.WriteLineIf(bLDbg, "bolding: " & iValue.ToString)
+                iBoldCardHead = CType(sMem.Substring(iLoc2 + 1, iLoc3 - 2 - iLoc2).Trim, Integer)
+                Debug.WriteLineIf(bLDbg, "bolding: " & iBoldCardHead.ToString)
                 ' Values other than 0 to 3 leave both bold flags as they were.
-                Select Case CInt(iValue)
+                Select Case CInt(iBoldCardHead)
                     Case 0
                         bBoldHeader = False
                         bBoldCards = False

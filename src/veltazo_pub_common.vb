@@ -180,9 +180,9 @@ Module Module1
         'Generate DLM-file from PBN-board data fed in
         On Error GoTo L1
         fSaveToDLM = False
-        Dim iTempFPtr As Integer, sTxt1 As String, iCheckSumGlobal As Integer, sTxt2 As String, sTxt3 As String, iCheckSumLocal As Integer, iCurrentDealLocal As Integer, iCrypto As Integer
-        Dim iJstenFromBoard As Integer, nextBoardToDuplimate As Integer, PrintOuts As Integer, Duplicates As Integer, dealingMethod As Integer
-        Dim bernasconi As Integer, memberOfPairs As Integer, iDealNumberL As Integer
+        Dim iTempFPtr As Integer, sTxt1 As String, iCheckSumGlobal As Integer, sTxt2 As String, sTxt3 As String, iCheckSumLocal As Integer, iCurrentDealLocal As Integer, iLetter As Integer
+        Dim iSecondSeat As Integer, nextBoardToDuplimate As Integer, PrintOuts As Integer, Duplicates As Integer, dealingMethod As Integer
+        Dim bernasconi As Integer, memberOfPairs As Integer, iFirstSeat As Integer
         Dim jstenFromBoard As Integer, crypto As Integer
         iCurrentDealLocal = 0 : iCheckSumGlobal = 0
         iTempFPtr = FreeFile()
@@ -198,7 +198,6 @@ Module Module1
         bernasconi = 0
         Duplicates = 0
         crypto = 0
-        iDealNumberL = 0
         ' Header checksum XORs the header values with a leading 1. With the fixed values here, the
         ' four 1s cancel out, so it reduces to iFirstDeal Xor iLastDeal. For example, 1 Xor 16 =
         ' 17. Changing any header value written below means changing it in this expression too.
@@ -253,15 +252,15 @@ Module Module1
                 ' Each of the 26 characters encodes two consecutive cards, so 52 cards give 26
                 ' characters.
                 For bernasconi = 1 To 26
-                    iDealNumberL = aBernasconiArray((2 * bernasconi) - 1)
-                    iJstenFromBoard = aBernasconiArray(2 * bernasconi)
+                    iFirstSeat = aBernasconiArray((2 * bernasconi) - 1)
+                    iSecondSeat = aBernasconiArray(2 * bernasconi)
                     ' Both cards' seats (1 to 4) combine into one letter from "a" to "p". For
                     ' example, N then N gives "a", N then W gives "d", and W then W gives "p".
                     ' This needs every slot from 1 to 52 to hold a seat 1..4, so all 52 cards must
                     ' be present in mCards.
-                    iCrypto = 4 * (iDealNumberL - 1) + (iJstenFromBoard - 1) + Asc("a")
-                    iCheckSumLocal = iCheckSumLocal Xor iCrypto
-                    sTxt2 = sTxt2 & Chr(iCrypto)
+                    iLetter = 4 * (iFirstSeat - 1) + (iSecondSeat - 1) + Asc("a")
+                    iCheckSumLocal = iCheckSumLocal Xor iLetter
+                    sTxt2 = sTxt2 & Chr(iLetter)
                 Next
                 sTxt3 = iCheckSumLocal.ToString
                 ' Padded to three digits, e.g. a checksum of 7 is written as "007".
