@@ -1418,7 +1418,7 @@ L0:
 
         Dim iLen As Integer = 196, iWid As Integer = 532, iX As Integer = 334, iY As Integer = 22, iTxtWid As Integer = 240,
               iVSpace As Integer = 36, iLSp As Integer = 15, ih As Integer = 22, iLWid As Integer = 180,
-              iVDisp As Integer = 24, iHDisp As Integer = 24, iTextwidth As Integer = 250, iRowStep As Integer = iButtonAmount
+              iVDisp As Integer = 24, iHDisp As Integer = 24, iTextwidth As Integer = 250, iRowStep As Integer = 18
         On Error GoTo 0
         grHeaderText.Name = "SelectHeaderTexts"
         grHeaderText.Location = New Point(iX, iY)
@@ -1432,7 +1432,6 @@ L0:
             oBut3 As New Button, ocalendar As New DateTimePicker
 
         oLab1.Location = New Point(iHDisp, iVDisp)
-        ' iRowStep (18) serves as the vertical step of this layout.
         oTxt1.Location = New Point(iHDisp, iVDisp + iRowStep)
         oLab2.Location = New Point(iHDisp, iVDisp + 3 * iRowStep)
         oTxt2.Location = New Point(iHDisp, iVDisp + 4 * iRowStep)
@@ -1879,8 +1878,7 @@ L0:
                         If iCol = 0 Then
                             sMakeableOne(14) = myMakeableResult(iRow, iCol).ToString
                         ElseIf iCol = 1 Then
-                            ' iButtonAmount is 18 here, the same slot as 14 + 4 for column 1.
-                            sMakeableOne(iButtonAmount) = myMakeableResult(iRow, iCol).ToString
+                            sMakeableOne(18) = myMakeableResult(iRow, iCol).ToString
                         ElseIf iCol = 2 Then
                             sMakeableOne(16) = myMakeableResult(iRow, iCol).ToString
                         ElseIf iCol = 3 Then
@@ -1976,14 +1974,14 @@ L0:
         s1 = sPBN.Substring(0, 1)
         ij = InStr(sHand, s1) - 1
         ' After the two-character prefix such as "N:", a full deal is 67 characters. That is four
-        ' hands of 13 cards plus 3 suit dots each (16), joined by 3 spaces, and 89 − 22 is that
-        ' 67. ij is the 0-based position of the first hand's letter in sHand ("NESW").
-        sPBNar = sPBN.Substring(2, 89 - 22).Split(" "c)
+        ' hands of 13 cards plus 3 suit dots each (16), joined by 3 spaces. ij is the 0-based
+        ' position of the first hand's letter in sHand ("NESW").
+        sPBNar = sPBN.Substring(2, 67).Split(" "c)
         ' Reorders the hands so the string starts with North. Example: for "E:" (ij = 1), North is
         ' the fourth hand listed, so (4 − 1) Mod 4 = 3 picks it first, and 0, 1, 2 then give East,
         ' South, West. The "N:" prefix is added only to be cut off again by the same Substring.
         sPBN = ("N:" + sPBNar((4 - ij) Mod 4) + " " + sPBNar((5 - ij) Mod 4) + " " + sPBNar((6 - ij) Mod 4) + " " +
-            sPBNar((7 - ij) Mod 4)).Substring(2, 89 - 22)
+            sPBNar((7 - ij) Mod 4)).Substring(2, 67)
 
         sPBNar = sPBN.Split(" "c)
         ' ReDim gives each call a fresh 4 × 4 array, so a structure returned earlier keeps its own
