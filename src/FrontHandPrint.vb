@@ -102,9 +102,7 @@ Public Class FrontHandPrint
     End Structure
 
     Public Function f_ShowsMyControlNumbers() As Boolean
-        Dim b As Boolean = True
-        b = True
-        Return b
+        Return True
     End Function
     Private Sub FrontHandPrint_Activated(sender As Object, e As EventArgs) Handles MyBase.Activated
         ' Runs once, on the first activation, which comes after Form1_Load. The checkbox states
@@ -268,7 +266,7 @@ Public Class FrontHandPrint
         Debug.WriteLineIf(0 = 1, "sRightLower: " + sSecondRowRight)
         Debug.WriteLineIf(0 = 1, "iFirstdeal: " + iFirstDealToPrint.ToString)
         Debug.WriteLineIf(0 = 1, "iLastdeal: " + iLastDealToPrint.ToString)
-        Debug.WriteLineIf(0 = 1, "iIndexToDealsPerPage: " & CType(iIndexToDealsPerPage, String))
+        Debug.WriteLineIf(0 = 1, "iIndexToDealsPerPage: " & iIndexToDealsPerPage)
         Debug.WriteLineIf(0 = 1, "iSuitSymbol: " + iSuitSymbol.ToString)
         Debug.WriteLineIf(0 = 1, "bBoldHeader: " + bBoldHeader.ToString)
         Debug.WriteLineIf(0 = 1, "bBoldCards: " + bBoldCards.ToString)
@@ -290,7 +288,6 @@ Public Class FrontHandPrint
         oButton.Font = ofnt
         Debug.WriteLineIf(bLDbg, "this is Load 05")
         Debug.WriteLineIf(bLDbg, "this is Load 06")
-        oButton.Font = ofnt
         Debug.WriteLineIf(bLDbg, "this is Load 07")
         Refresh()
         oButton.Enabled = False
@@ -315,7 +312,7 @@ Public Class FrontHandPrint
             sMem As String, sLeft As String = "", bTrimmed As Boolean
         Dim b1 As Boolean = True, b2 As Boolean = True, b3 As Boolean = True, b4 As Boolean = True, b5 As Boolean = True, b6 As Boolean = True
         Dim sSearchE As String = "[Deal ""N:", sSearchA As String = "[Deal """, sSearchL As String = "[Deal """"]"
-        Dim oButton As Button, fl As FileStream, br As BinaryReader, sTeFileN As Object
+        Dim oButton As Button, fl As FileStream, br As BinaryReader
         On Error GoTo L0
         Debug.WriteLineIf(LDbg, "called from: " + myRoutine)
         Debug.WriteLineIf(LDbg, "first time sPBNdriveFolderFileInEvent: " + sPBNdriveFolderFileInEvent)
@@ -588,7 +585,7 @@ Public Class FrontHandPrint
         Else
             ReDim sPBNdeals(100)
         End If
-        Debug.WriteLineIf(LDbg, "now  iPBNdealsInFile: " + CType(100, String))
+        Debug.WriteLineIf(LDbg, "now  iPBNdealsInFile: 100")
         If iLoc >= 161 Then
             MsgBox("There are more than 160 deals" + vbNewLine + "in one file. This is too much" + vbNewLine + "for Handprint. Exiting reading" + vbNewLine + "of PBN-file", vbCritical, "Change your PBN")
             Return False
@@ -656,31 +653,31 @@ Public Class FrontHandPrint
         oLabel.Enabled = False
         Debug.WriteLineIf(LDbg, "before olbl.refresh")
         oLabel.Refresh()
-        If iPBNdealsInFile >= 4 And (1 And 1) Then
-            Debug.WriteLineIf(LDbg, "------0----------------------ii " & CType(iLoc, String))
+        If iPBNdealsInFile >= 4 Then
+            Debug.WriteLineIf(LDbg, "------0----------------------ii " & iLoc)
             Debug.WriteLineIf(LDbg, sPBNdeals(0))
-            Debug.WriteLineIf(LDbg, "------1----------------------kk " & CType(iLen, String))
+            Debug.WriteLineIf(LDbg, "------1----------------------kk " & iLen)
             Debug.WriteLineIf(LDbg, sPBNdeals(1))
-            Debug.WriteLineIf(LDbg, "------2----------------------mm " & CType(iDealsRead, String))
+            Debug.WriteLineIf(LDbg, "------2----------------------mm " & iDealsRead)
             Debug.WriteLineIf(LDbg, sPBNdeals(2))
-            Debug.WriteLineIf(LDbg, "------3----------------------nn " & CType(iWrite, String))
+            Debug.WriteLineIf(LDbg, "------3----------------------nn " & iWrite)
             Debug.WriteLineIf(LDbg, sPBNdeals(3))
 
             Debug.WriteLineIf(LDbg, "------4----------------------")
             Debug.WriteLineIf(LDbg, sPBNdeals(4))
 
-            Debug.WriteLineIf(LDbg, "------" & CType(iPBNdealsInFile - 3, String) & "---------------------")
+            Debug.WriteLineIf(LDbg, "------" & (iPBNdealsInFile - 3) & "---------------------")
 
             Debug.WriteLineIf(LDbg, sPBNdeals(iPBNdealsInFile - 3))
-            Debug.WriteLineIf(LDbg, "------" & CType(iPBNdealsInFile - 2, String) & "---------------------")
+            Debug.WriteLineIf(LDbg, "------" & (iPBNdealsInFile - 2) & "---------------------")
 
             Debug.WriteLineIf(LDbg, sPBNdeals(iPBNdealsInFile - 2))
-            Debug.WriteLineIf(LDbg, "------" & CType(iPBNdealsInFile - 1, String) & "---------------------")
+            Debug.WriteLineIf(LDbg, "------" & (iPBNdealsInFile - 1) & "---------------------")
 
             Debug.WriteLineIf(LDbg, sPBNdeals(iPBNdealsInFile - 1))
-            Debug.WriteLineIf(LDbg, "------" & CType(iPBNdealsInFile + 0, String) & "---------------------")
+            Debug.WriteLineIf(LDbg, "------" & iPBNdealsInFile & "---------------------")
 
-            Debug.WriteLineIf(LDbg, sPBNdeals(iPBNdealsInFile + 0))
+            Debug.WriteLineIf(LDbg, sPBNdeals(iPBNdealsInFile))
             Debug.WriteLineIf(LDbg, "------end--------------------")
         End If
         oButton = Me.Controls(5).Controls(8)
@@ -689,14 +686,13 @@ Public Class FrontHandPrint
 
         ' An existing event JPG is shown. Otherwise the JPG used at the last Make pdf (sMemoryJPG)
         ' is copied in. Otherwise the button turns red and asks for a file.
-        sTeFileN = sJPGdriveFolderFileInEvent
-        Debug.WriteLineIf(LDbg, "after sTeFileN " & sTeFileN)
-        If File.Exists(sTeFileN) Then
+        Debug.WriteLineIf(LDbg, "sJPGdriveFolderFileInEvent " & sJPGdriveFolderFileInEvent)
+        If File.Exists(sJPGdriveFolderFileInEvent) Then
             oButton.Text = "Perhaps you want to change the JPG logo file"
             b4 = fShowDefaultJPG(LDbg)
         Else
             If File.Exists(sMemoryJPG) Then
-                FileCopy(sMemoryJPG, sTeFileN)
+                FileCopy(sMemoryJPG, sJPGdriveFolderFileInEvent)
                 oButton.Text = "This is the default JPG used last time"
                 b4 = fShowDefaultJPG(LDbg)
             Else
@@ -706,10 +702,8 @@ Public Class FrontHandPrint
             End If
         End If
 
-        sTeFileN = ""
         oButton.Enabled = True
 
-        Debug.WriteLineIf(LDbg, "after sTeFileN fileexist " & sTeFileN)
         Debug.WriteLineIf(LDbg, "sDLMdriveFolderFileInEvent " & sDLMdriveFolderFileInEvent)
 
         If Not File.Exists(sDLMdriveFolderFileInEvent) Then
@@ -850,8 +844,8 @@ L1:
         Debug.WriteLineIf(bShowDataToIni, "sRightLower: " + sSecondRowRight)
         Debug.WriteLineIf(bShowDataToIni, "iFirstdeal: " + iFirstDealToPrint)
         Debug.WriteLineIf(bShowDataToIni, "iLastdeal: " + iLastDealToPrint)
-        Debug.WriteLineIf(bShowDataToIni, "iIndexToDealsPerPage: " & CType(iIndexToDealsPerPage, String))
-        Debug.WriteLineIf(bShowDataToIni, "iSuitSymbol: " & CType(iSuitSymbol, String))
+        Debug.WriteLineIf(bShowDataToIni, "iIndexToDealsPerPage: " & iIndexToDealsPerPage)
+        Debug.WriteLineIf(bShowDataToIni, "iSuitSymbol: " & iSuitSymbol)
         Debug.WriteLineIf(bShowDataToIni, "bBoldHeader: " + bBoldHeader.ToString)
         Debug.WriteLineIf(bShowDataToIni, "bBoldCards: " + bBoldCards.ToString)
         Debug.WriteLineIf(bShowDataToIni, "bMakeableChecked: " + bMakeableChecked.ToString)
@@ -884,7 +878,6 @@ L1:
                 olbl.Text = "Calculating makeable using Bo Haglund's DD-solver"
                 olbl.Refresh()
 
-                bOK = 0 = 1
                 ' fGenerateMakeable runs to the end on the UI thread before returning. The
                 ' progress bar is repainted only by its explicit Refresh calls.
                 bOK = fGenerateMakeable(0 = 1)
@@ -987,7 +980,7 @@ L0:
         ' day and month, so day 5 and month 3 become "05" and "03". Other formats are appended as
         ' read.
         If InStr(sDate, ".") > 0 Then
-            Dim sDateParts() As String = sDate.Split(CType(".", Char))
+            Dim sDateParts() As String = sDate.Split("."c)
             ' DayOfWeek runs from 0 (Sunday) to 6, so the weekday comes from the first column of
             ' sWeekDays and row 7 is never used here.
             Dim iWeekDay As Integer = CType(New DateTime(CType(sDateParts(2), Integer), CType(sDateParts(1), Integer), CType(sDateParts(0), Integer)).DayOfWeek, Integer)
@@ -1081,7 +1074,7 @@ L0:
     ''' Shows or hides the JPG button together with the logo box.
     ''' </summary>
     Private Sub subLOGO(sender As Object, e As EventArgs)
-        bPrintLogo = CBool(CType(Controls(8).Controls(6), CheckBox).Checked)
+        bPrintLogo = CType(Controls(8).Controls(6), CheckBox).Checked
         Controls(5).Controls(8).Visible = bPrintLogo
     End Sub
     Private Sub subMakeable(sender As Object, e As EventArgs)
@@ -1453,7 +1446,7 @@ L0:
         oTxt3.Font = New Font("Courier New", iFot, FontStyle.Bold)
         oTxt4.Font = New Font("Courier New", iFot, FontStyle.Bold)
         oBut1.Font = New Font("Arial Black", 12)
-        oBut1.Width = CType(iTxtWid, Short)
+        oBut1.Width = iTxtWid
         oBut1.TextAlign = ContentAlignment.MiddleCenter
         oBut1.Enabled = True
         oBut2.Enabled = False
@@ -1581,9 +1574,9 @@ L0:
         oCboIni.Name = "cboFirstDeal"
         oCboEnd.Name = "cboLastDeal"
         oLab3.Name = "lblFileNameNoPath"
-        oCboIni.SelectedItem = CType(1, String)
+        oCboIni.SelectedItem = "1"
         ' The default range 1 to 24 matches the default 24-deals-per-page setting.
-        oCboEnd.SelectedItem = CType(24, String)
+        oCboEnd.SelectedItem = "24"
         oLab1.Text = sDealsToPrint(1)
         oLab2.Text = sDealsToPrint(2)
         oLab3.Text = sDealsToPrint(3)
@@ -1808,7 +1801,6 @@ L0:
         Dim iRow As Integer, iCol As Integer
 
         Dim myMakeableResult(4, 3) As Integer
-        Dim sHelp As String = ""
 
         For ii = 1 To iPBNdealsInFile
 
@@ -1851,10 +1843,6 @@ L0:
             If iDDSCode <> 1 Then
                 Debug.WriteLineIf(bdbg, "ii: " + ii.ToString + " probably error error : " + iDDSCode.ToString)
                 Debug.WriteLineIf(bdbg, "Bo Haglund tells: " + sDDSError(-iDDSCode))
-            End If
-            If ii > 120 Then
-
-                sHelp = sHelp & "ii: " & ii.ToString & " " & iDDSCode.ToString & vbCrLf
             End If
 
             ' Result rows 0 to 3 go to the groups headed S, H, D, C (starting at slots 24, 34, 44,
@@ -1970,7 +1958,6 @@ L0:
         Dim sPBNar() As String, sCol() As String
 
         On Error GoTo L0
-        s1 = ""
         s1 = sPBN.Substring(0, 1)
         ij = InStr(sHand, s1) - 1
         ' After the two-character prefix such as "N:", a full deal is 67 characters. That is four
@@ -2452,7 +2439,7 @@ L0:
                 iLoc3 = InStr(iLoc2, sMem, vbNewLine)
                 sValue = sMem.Substring(iLoc2 + 1, iLoc3 - 2 - iLoc2).Trim
                 Debug.WriteLineIf(bLDbg, "PrintHPpoints: " & sValue)
-                bHonorPointsChecked = CType(IIf(sValue = "Yes", True, False), Boolean)
+                bHonorPointsChecked = (sValue = "Yes")
             End If
             sSearch = "PrintStatistics"
             iLoc1 = InStr(sMem, sSearch)
@@ -2461,7 +2448,7 @@ L0:
                 iLoc3 = InStr(iLoc2, sMem, vbNewLine)
                 sValue = sMem.Substring(iLoc2 + 1, iLoc3 - 2 - iLoc2).Trim
                 Debug.WriteLineIf(bLDbg, "PrintStatistics: " & sValue)
-                bStatisiticsChecked = CType(IIf(sValue = "Yes", True, False), Boolean)
+                bStatisiticsChecked = (sValue = "Yes")
             End If
 
             Debug.WriteLineIf(bdbg, "before: SuitSymbol")
@@ -2487,7 +2474,7 @@ L0:
                 iBoldCardHead = CType(sMem.Substring(iLoc2 + 1, iLoc3 - 2 - iLoc2).Trim, Integer)
                 Debug.WriteLineIf(bLDbg, "bolding: " & iBoldCardHead.ToString)
                 ' Values other than 0 to 3 leave both bold flags as they were.
-                Select Case CInt(iBoldCardHead)
+                Select Case iBoldCardHead
                     Case 0
                         bBoldHeader = False
                         bBoldCards = False
@@ -2629,7 +2616,7 @@ L0:
 
     Public Function fDealsPerPage(iIndex As Integer) As String
         Dim s As String
-        Select Case CType(iIndex, Integer)
+        Select Case iIndex
             Case 0 : s = "1"
             Case 1 : s = "2"
             Case 2 : s = "4L"
