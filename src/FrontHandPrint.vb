@@ -309,7 +309,7 @@ Public Class FrontHandPrint
     Private Function fLoadPBN(bAskForPBNfileName As Boolean, bDbg As Boolean) As Boolean
         Dim LDbg As Boolean = bDbg
         Dim iPLoc, iLoc, iLen, iDealsRead, iWrite As Integer, sOnlyFile, sPBNstm, sLayer As String,
-            sMem As String, sLeft As String = "", bTrimmed As Boolean
+            sMem As String, bTrimmed As Boolean
         Dim b1 As Boolean = True, b2 As Boolean = True, b3 As Boolean = True, b4 As Boolean = True, b5 As Boolean = True, b6 As Boolean = True
         Dim sSearchE As String = "[Deal ""N:", sSearchA As String = "[Deal """, sSearchL As String = "[Deal """"]"
         Dim oButton As Button, fl As FileStream, br As BinaryReader
@@ -719,8 +719,6 @@ Public Class FrontHandPrint
                     iLen = 0
                     Do
                         mCards(iPLoc, iLen, iLoc) = MyCrdN(iPLoc, iLen)
-
-                        If iLoc = 1 Or iLoc = 2 Or iLoc = 3 Then sLeft = sLeft & mCards(iPLoc, iLen, iLoc) & " "
                         iLen = iLen + 1
                     Loop Until iLen > 3
                     iPLoc = iPLoc + 1
@@ -2125,7 +2123,7 @@ L0:
     ''' Writes the same settings to the event DATA folder and to aux_files, and to the program
     ''' folder when the ini was read from there. Returns False on any error.
     ''' </summary>
-    Private Function fWriteKludgeINI(aa As String, bDebugWKI As Boolean) As Boolean
+    Private Function fWriteKludgeINI(sCaller As String, bDebugWKI As Boolean) As Boolean
         Dim iLoc As Integer, sMem As String
         On Error GoTo L0
 
