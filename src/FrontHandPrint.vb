@@ -882,9 +882,7 @@ L1:
                 ' A runtime error while solving returns False: no KBL is written and HandprintPBN
                 ' is not started.
                 If Not bOK Then oProgress.Visible = False : olbl.Text = "" : Exit Sub
-                Do
-                    Application.DoEvents()
-                Loop Until bOK
+                Application.DoEvents()
                 oProgress.Visible = False
                 olbl.Text = "Everything solved, starting HandPrint after 5 seconds"
                 olbl.Refresh()
