@@ -5,9 +5,7 @@ Namespace Tests
         <Fact>
         Public Sub ChosenFileIsCopiedCleanedCountedAndConvertedToDlm()
             If Spawned(Me) Then Return
-            Ui.Clean("Club")
-            Ui.Files.Enqueue(Pbn.Club())
-            Dim form = Ui.StartAndLoad()
+            Dim form = MakePdfTests.Loaded(False)
             Dim copy As String = File.ReadAllText(Data & "Club#1.pbn")
             Assert.True(File.Exists(Data & "Club#1_backup.pbn"))
             Assert.DoesNotContain(" " & vbCrLf, copy)

@@ -2,12 +2,6 @@ Namespace Tests
     Public Class LogoTests
         Shared ReadOnly Data As String = Ui.ClubData
 
-        Shared Function Loaded() As Global.FrontHandPrint.FrontHandPrint
-            Ui.Clean("Club")
-            Ui.Files.Enqueue(Pbn.Club())
-            Return Ui.StartAndLoad()
-        End Function
-
         Shared Function Jpg() As String
             Dim path As String = Ui.Program & "pick/logo.jpg"
             Using picture As New Bitmap(40, 20)
@@ -19,7 +13,7 @@ Namespace Tests
         <Fact>
         Public Sub JpgButtonCopiesTheChosenFileToTheEventAndAsMyLogo()
             If Spawned(Me) Then Return
-            Dim form = Loaded()
+            Dim form = MakePdfTests.Loaded(False)
             Ui.Files.Enqueue(Jpg())
             CType(form.Controls(5).Controls(8), Button).PerformClick()
             Assert.Equal(File.ReadAllBytes(Jpg()), File.ReadAllBytes(Data & "Club#1.jpg"))
@@ -30,7 +24,7 @@ Namespace Tests
         <Fact>
         Public Sub JpgButtonShowsMyLogoInFrmShowJPG()
             If Spawned(Me) Then Return
-            Dim form = Loaded()
+            Dim form = MakePdfTests.Loaded(False)
             File.Copy(Jpg(), Ui.Aux & "myLogo.jpg")
             CType(form.Controls(5).Controls(8), Button).PerformClick()
             Assert.Equal(New Size(40, 20), Ui.JpgShown.Size)
@@ -41,7 +35,7 @@ Namespace Tests
         <Fact>
         Public Sub LogoCheckBoxHidesAndShowsTheJpgButton()
             If Spawned(Me) Then Return
-            Dim form = Loaded()
+            Dim form = MakePdfTests.Loaded(False)
             Dim logo = CType(form.Controls(8).Controls(6), CheckBox)
             Ui.Click(logo)
             Assert.False(form.Controls(5).Controls(8).Visible)
